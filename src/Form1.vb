@@ -89,6 +89,21 @@ Public Class Form1
         End Try
     End Sub
 
+    Private Sub ChangeBtn_Click(sender As Object, e As EventArgs)
+        ' Under Mono, Refresh clears the list without a SelectedIndexChanged, so Update can be
+        ' clicked with no row selected.
+        If ProcessListView.SelectedItems.Count = 0 Then
+            Return
+        End If
+
+        Dim windowHandle As IntPtr = FindWindowByProcessId(Integer.Parse(ProcessListView.SelectedItems(0).SubItems(2).Text))
+        If windowHandle <> IntPtr.Zero Then
+            ' A Declare hands a String back ByRef; the parentheses keep NewTitleTxt.Text as typed.
+            SendMessage(windowHandle, WM_SETTEXT, IntPtr.Zero, (NewTitleTxt.Text))
+            ChangeWindowTitleWithEnumChildWindows(windowHandle, NewTitleTxt.Text)
+        End If
+    End Sub
+
     Private Sub RefreshBtn_Click_1(sender As Object, e As EventArgs) Handles RefreshBtn.Click
         RefreshProcessList()
     End Sub
