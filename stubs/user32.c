@@ -58,13 +58,14 @@ int GetWindowThreadProcessId(Window hWnd, int *processId)
     XResClientIdSpec spec = { hWnd, XRES_CLIENT_ID_PID_MASK };
     XResClientIdValue *values = NULL;
     long count = 0, i;
+    pid_t pid;
 
     *processId = 0;
     if (!get_display() || XResQueryClientIds(display, 1, &spec, &count, &values) != Success)
         return 0;
     for (i = 0; i < count; i++)
-        if (XResGetClientPid(&values[i]) > 0)
-            *processId = XResGetClientPid(&values[i]);
+        if ((pid = XResGetClientPid(&values[i])) > 0)
+            *processId = pid;
     XResClientIdsDestroy(count, values);
     return 0;
 }
@@ -72,14 +73,15 @@ int GetWindowThreadProcessId(Window hWnd, int *processId)
 int SetWindowText(Window hWnd, const char *text)
 {
     Atom utf8;
+    int length = strlen(text);
 
     if (!get_display())
         return 0;
     utf8 = XInternAtom(display, "UTF8_STRING", False);
     XChangeProperty(display, hWnd, XA_WM_NAME, utf8, 8, PropModeReplace,
-                    (const unsigned char *)text, strlen(text));
+                    (const unsigned char *)text, length);
     XChangeProperty(display, hWnd, XInternAtom(display, "_NET_WM_NAME", False), utf8, 8,
-                    PropModeReplace, (const unsigned char *)text, strlen(text));
+                    PropModeReplace, (const unsigned char *)text, length);
     XFlush(display);
     return 1;
 }
