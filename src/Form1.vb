@@ -32,12 +32,18 @@ Public Class Form1
 
     Private Sub RefreshProcessList()
         ProcessListView.Items.Clear()
+        ProcessListView.SmallImageList.Images.Clear()
 
         For Each proc As Process In Process.GetProcesses()
             ' Processes without a main window have an empty title and are left out of the list.
             If Not String.IsNullOrEmpty(proc.MainWindowTitle) Then
                 Dim item As New ListViewItem(proc.MainWindowTitle)
-                item.SubItems.Add(proc.ProcessName)
+                ' A process that ends during the refresh no longer has a name to read and is left out.
+                Try
+                    item.SubItems.Add(proc.ProcessName)
+                Catch ex As InvalidOperationException
+                    Continue For
+                End Try
                 item.SubItems.Add(proc.Id.ToString())
 
                 ' Reading MainModule can throw for processes this one cannot open. The row is
@@ -46,6 +52,7 @@ Public Class Form1
                     Dim iconHandle As Icon = Icon.ExtractAssociatedIcon(proc.MainModule.FileName)
                     ' Images are keyed by process id, so ImageKey links each row to its icon.
                     ProcessListView.SmallImageList.Images.Add(proc.Id.ToString(), iconHandle)
+                    iconHandle.Dispose()
                     item.ImageKey = proc.Id.ToString()
                 Catch ex As Exception
                 End Try

@@ -14,6 +14,11 @@ Public Class Form1Tests
             Assert.Null(RowOf(form, second))
             form.RefreshBtn.PerformClick()
             Assert.NotNull(RowOf(form, second))
+            Assert.Equal(form.ProcessListView.Items.Cast(Of ListViewItem).Count(Function(item) item.ImageKey <> ""), form.ProcessListView.SmallImageList.Images.Count)
+            Start("sh", "-c ""while :; do /bin/true; done""")
+            For refresh As Integer = 1 To 5
+                form.RefreshBtn.PerformClick()
+            Next
         End Using
     End Sub
 
