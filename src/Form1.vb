@@ -111,7 +111,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub RefreshBtn_Click_1(sender As Object, e As EventArgs) Handles RefreshBtn.Click
+    Private Sub RefreshBtn_Click(sender As Object, e As EventArgs) Handles RefreshBtn.Click
         RefreshProcessList()
     End Sub
 
