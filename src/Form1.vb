@@ -116,7 +116,6 @@ Public Class Form1
     End Sub
 
     Private Sub AboutBtn_Click(sender As Object, e As EventArgs) Handles AboutBtn.Click
-        Dim version As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
         Dim message As String =
             "Window Title Changer v1.0" + vbCrLf + vbCrLf +
             "Created by Contoso Tools" + vbCrLf +
